@@ -94,6 +94,18 @@ Public Class RibbonW_RepPro
             Exit Sub
         End If
 
+        Call loadmain()
+
+        Exit Sub
+L0:
+    End Sub
+
+    ''' <summary>
+    ''' The part of RibbonW_RepPro_Load behind its licence check.
+    ''' </summary>
+    Friend Sub loadmain()
+        On Error GoTo L0
+
 
         Dim pProcMe1 As Process = Process.GetCurrentProcess()
         Dim pProcs1() As Process = System.Diagnostics.Process.GetProcessesByName("WINWORD")
@@ -257,7 +269,7 @@ L0:
     ''' On 64-bit Office, player sync is always turned off. On 32-bit, sync with no file chosen
     ''' opens the player and cancels the start.
     ''' </summary>
-    Private Sub BtnSRStart_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles BtnSRStart.Click
+    Friend Sub BtnSRStart_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles BtnSRStart.Click
 
         On Error GoTo L0
 
@@ -331,6 +343,14 @@ L0:
             ng_srstart("インストールしてし直してください。")
             Exit Sub
         End If
+
+        Call srstartmain(srn)
+    End Sub
+
+    ''' <summary>
+    ''' The part of srstart behind its licence checks.
+    ''' </summary>
+    Friend Sub srstartmain(ByVal srn As Integer)
 
         ' Zero input devices opens the Sound panel so the user can enable one, then the buttons
         ' return to idle.
@@ -521,7 +541,7 @@ L0:
         formwebp.WebBrowser1.ScriptErrorsSuppressed = True
 
         ' The same irv is used in the browser URL below, so both pages sit under one server path.
-        formwebp.WebBrowser1.Navigate(New Uri("https://service.example/W-RepPro/WebVoiceMain/" + irv + "/SRResult" + (jj + 1).ToString() + ".aspx?id=" & hash))
+        formwebp.WebBrowser1.Navigate(New Uri(My.Settings.ServiceUrl + "WebVoiceMain/" + irv + "/SRResult" + (jj + 1).ToString() + ".aspx?id=" & hash))
 
         ' This blocks, pumping messages, until the hidden WebBrowser finishes loading. Ribbon
         ' events can run during the loop.
@@ -566,7 +586,7 @@ L0:
         rrn = randomval.Next(10)
         rrs = rans(rrn)
 
-        hubConnection = New HubConnection("https://service.example/W-RepPro/SVRVV3/" + rrs + "/")
+        hubConnection = New HubConnection(My.Settings.ServiceUrl + "SVRVV3/" + rrs + "/")
         Try
             myHub = hubConnection.CreateHubProxy("vHub")
             ' Wait blocks this thread until the connection starts or fails. A failure arrives as
@@ -724,9 +744,9 @@ L0:
             If ComBLang.Text = "日本語" Then
                 ' The query carries the session values: id=usernamep, iv and ip as the decryption
                 ' IV and key, it as refresh seconds, and ir as the hub path.
-                webDriver.Navigate().GoToUrl("https://service.example/W-RepPro/WebVoiceMain/" + irv + "/Default.aspx?id=" & usernamep & "&iv=" & ivdatap & "&ip=" & ip & "&it=" & it & "&ir=" & rrs)
+                webDriver.Navigate().GoToUrl(My.Settings.ServiceUrl + "WebVoiceMain/" + irv + "/Default.aspx?id=" & usernamep & "&iv=" & ivdatap & "&ip=" & ip & "&it=" & it & "&ir=" & rrs)
             Else
-                webDriver.Navigate.GoToUrl("https://service.example/W-RepPro/WebVoiceMain/" + irv + "/English.aspx?id=" & usernamep & "&iv=" & ivdatap & "&ip=" & ip & "&it=" & it & "&ir=" & rrs)
+                webDriver.Navigate.GoToUrl(My.Settings.ServiceUrl + "WebVoiceMain/" + irv + "/English.aspx?id=" & usernamep & "&iv=" & ivdatap & "&ip=" & ip & "&it=" & it & "&ir=" & rrs)
             End If
 
         Catch ex As Exception
@@ -796,7 +816,7 @@ L0:
 
     End Sub
 
-    Private Sub BtnSRStop_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles BtnSRStop.Click
+    Friend Sub BtnSRStop_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles BtnSRStop.Click
         On Error GoTo L0
         Call srstop(0)
         BtnSRStart.Enabled = True
@@ -1041,6 +1061,14 @@ L0:
             ng_msg("インストールしてし直してください。", "", "")
             Exit Sub
         End If
+
+        Call kutotenmain()
+    End Sub
+
+    ''' <summary>
+    ''' The part of kutoten behind its licence checks.
+    ''' </summary>
+    Friend Sub kutotenmain()
 
         doc = Globals.ThisAddIn.Application.ActiveDocument
         Dim rng As Microsoft.Office.Interop.Word.Range = doc.Range
@@ -1803,6 +1831,18 @@ L0:
             Exit Sub
         End If
 
+        Call removecrmain()
+
+        Exit Sub
+L9:
+    End Sub
+
+    ''' <summary>
+    ''' The part of removecr behind its licence checks.
+    ''' </summary>
+    Friend Sub removecrmain()
+        On Error GoTo L9
+
         doc = Globals.ThisAddIn.Application.ActiveDocument
         Dim rng As Microsoft.Office.Interop.Word.Range = doc.Range
         Dim ReplaceStr As String
@@ -1929,6 +1969,18 @@ L9:
             ng_srstart("インストールしてし直してください。")
             Exit Sub
         End If
+
+        Call removespacemain()
+
+        Exit Sub
+L6:
+    End Sub
+
+    ''' <summary>
+    ''' The part of removespace behind its licence checks.
+    ''' </summary>
+    Friend Sub removespacemain()
+        On Error GoTo L6
 
         doc = Globals.ThisAddIn.Application.ActiveDocument
         Dim rng As Microsoft.Office.Interop.Word.Range = doc.Range
@@ -2171,7 +2223,7 @@ L0:
         mo.Dispose()
         Dim urlstr As String = "?Ma=" & macadd & "&Us=" & usename & "&Vo=" & volserial
         formwebp.WebBrowserCheck.Url = _
-                New System.Uri("https://service.example/W-RepPro/License/LicenseCheck.aspx" & urlstr)
+                New System.Uri(My.Settings.ServiceUrl + "License/LicenseCheck.aspx" & urlstr)
 
         Exit Sub
 
@@ -2396,6 +2448,18 @@ L0:
             ng_srstart("インストールしてし直してください。")
             Exit Sub
         End If
+
+        Call removenummain()
+
+        Exit Sub
+L0:
+    End Sub
+
+    ''' <summary>
+    ''' The part of removenum behind its licence checks.
+    ''' </summary>
+    Friend Sub removenummain()
+        On Error GoTo L0
 
         doc = Globals.ThisAddIn.Application.ActiveDocument
         Dim rng As Microsoft.Office.Interop.Word.Range = doc.Range

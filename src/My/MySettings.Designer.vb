@@ -43,5 +43,34 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        ''' <summary>
+        ''' The base URL of the recognition service: the licence page, the result and recognition pages and
+        ''' the hub are all under it.
+        ''' </summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://service.example/W-RepPro/")>  _
+        Public ReadOnly Property ServiceUrl() As String
+            Get
+                Return CType(Me("ServiceUrl"),String)
+            End Get
+        End Property
     End Class
+End Namespace
+
+Namespace My
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.W_RepPro.My.MySettings
+            Get
+                Return Global.W_RepPro.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
