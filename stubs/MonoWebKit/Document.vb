@@ -13,7 +13,7 @@ Namespace Mono.WebKit
             Return MyBase.GetHashCode()
         End Function
         Public Overrides Function Equals(obj As Object) As Boolean Implements INode.Equals
-            Return obj Is Me
+            Return MyBase.Equals(obj)
         End Function
 
         Private Function NoChildPlaced(newChild As INode, refChild As INode) As INode Implements INode.InsertBefore, INode.ReplaceChild

@@ -66,10 +66,13 @@ Namespace SpeechLib
             End Get
         End Property
 
-        ' "ja" -> ja-JP -> "411"; a language without an LCID gets "".
+        ' "en-us" -> "409", "ja" -> ja-JP -> "411"; a language without a culture of its own here
+        ' (en-us-nyc, en-029) gets "".
         Private Function Lcid(language As String) As String
             Try
-                Return Hex(CultureInfo.CreateSpecificCulture(language).LCID)
+                Dim c As New CultureInfo(language)
+                If c.IsNeutralCulture Then c = CultureInfo.CreateSpecificCulture(language)
+                Return Hex(c.LCID)
             Catch
                 Return ""
             End Try
@@ -82,11 +85,11 @@ Namespace SpeechLib
             Dim ssml As New StringBuilder
             Dim pos = 0
             For i = 0 To words.Count - 1
-                ssml.Append(SecurityElement.Escape(text.Substring(pos, words(i).Index - pos))).Append("<mark name=""").Append(i).Append("""/>")
+                ssml.Append(Between(text.Substring(pos, words(i).Index - pos))).Append("<mark name=""").Append(i).Append("""/>")
                 pos = words(i).Index
                 marks(i) = -1
             Next
-            ssml.Append(SecurityElement.Escape(text.Substring(pos)))
+            ssml.Append(Between(text.Substring(pos)))
             Dim bytes = Encoding.UTF8.GetBytes(ssml.Append(ChrW(0)).ToString())
             SyncLock sync
                 rate = sampleRate
@@ -111,6 +114,12 @@ Namespace SpeechLib
                     Return size
                 End Using
             End SyncLock
+        End Function
+
+        ' The text between two words for SSML. Its spaces become line feeds, which sound the same: after
+        ' ". " eSpeak NG looks ahead for an abbreviation and drops the mark that follows.
+        Private Function Between(s As String) As String
+            Return Regex.Replace(SecurityElement.Escape(s), "\s", vbLf)
         End Function
 
         ' Called by espeak_Synth with each piece of audio and its events (x86-64 espeak_EVENT, 40 bytes:

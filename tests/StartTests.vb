@@ -1,0 +1,48 @@
+''' <summary>Jobs 1, 2, 16, 17: start-up behind the registry check, licence refusal, version, licence tab.</summary>
+Public Class StartTests
+    Public Shared Sub RegistryCheckRefusesAndShowsOnlyTheLicenceGroup()
+        With Harness.Ribbon
+            Harness.Check(.GrpLicense.Visible AndAlso Not .GrpSR.Visible AndAlso Not .GrpEdit.Visible, "only the licence group")
+            Harness.Check(.LblLicence1.Label = "インストールしてし直してください。", "the reinstall message")
+        End With
+    End Sub
+
+    Public Shared Sub LoadBehindTheCheckSetsUpIdleButtons()
+        Dim recfile = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) + "\SolreZo\W-RepPro\recvoice.wav"
+        IO.File.WriteAllText(recfile, "old")
+        With Harness.Ribbon
+            .loadmain()
+            Harness.Check(.BtnSRStart.Enabled AndAlso Not .BtnSRStop.Enabled AndAlso Not .BtnReset.Enabled, "idle buttons")
+            Harness.Check(.ComBRefresh.Text = "10", "refresh 10")
+            Harness.Check(.formhotkeyp IsNot Nothing AndAlso .formwebp IsNot Nothing, "FormHotKey and FormWeb")
+        End With
+        Harness.Check(Not IO.File.Exists(recfile), "leftover recording deleted")
+    End Sub
+
+    Public Shared Sub GuardedButtonShowsTheWebLicenceRefusal()
+        Dim texts = Harness.Boxes(Sub() Harness.Ribbon.BtnSRStart.PerformClick())
+        Harness.Check(texts.SequenceEqual({"起動できませんでした。コード:13"}), "code 13, got " & String.Join("|", texts))
+        Harness.Check(Harness.Ribbon.BtnSRStart.Enabled AndAlso Not Harness.Ribbon.BtnSRStop.Enabled, "idle buttons")
+    End Sub
+
+    Public Shared Sub VersionOpensAboutBox()
+        Dim shown As Boolean
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each f In Application.OpenForms.OfType(Of AboutBox)().ToArray()
+                                       shown = f.LabelVersion.Text.Contains("3.0")
+                                       f.Close()
+                                   Next
+                               End Sub
+        timer.Start()
+        Harness.Ribbon.BtnVersion.PerformClick()
+        timer.Stop()
+        Harness.Check(shown, "AboutBox with the version")
+    End Sub
+
+    Public Shared Sub ZzOkHidesTheTab()
+        Harness.Ribbon.BtnOK.PerformClick()
+        Harness.Check(Not Harness.Ribbon.TabSR.Visible, "tab hidden")
+        Harness.Ribbon.TabSR.Visible = True
+    End Sub
+End Class
