@@ -67,14 +67,18 @@ Public Class Harness
 
     ''' <summary>
     ''' Runs action and answers each message box it shows, in order, with answers (then OK);
-    ''' returns the boxes' texts.
+    ''' returns the boxes' texts. Other dialogs it shows are handed to OnDialog.
     ''' </summary>
     Public Shared Function Boxes(action As Action, ParamArray answers As DialogResult()) As List(Of String)
         Dim texts As New List(Of String)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().ToArray()
-                                       If f.GetType().Name <> "MessageBoxForm" OrElse Not f.Visible Then Continue For
+                                       If Not f.Visible Then Continue For
+                                       If f.GetType().Name <> "MessageBoxForm" Then
+                                           If f.Modal AndAlso OnDialog IsNot Nothing Then OnDialog(f)
+                                           Continue For
+                                       End If
                                        texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
                                        f.DialogResult = If(texts.Count <= answers.Length, answers(texts.Count - 1), DialogResult.OK)
                                        f.Close()
@@ -88,6 +92,14 @@ Public Class Harness
         End Try
         Return texts
     End Function
+
+    ''' <summary>Presses keys in the host window.</summary>
+    Public Shared Sub Press(keys As Keys)
+        GetType(WordHost.HostForm).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Host, New Object() {New Message, keys})
+    End Sub
+
+    ''' <summary>What Boxes does with a dialog other than a message box.</summary>
+    Public Shared OnDialog As Action(Of Form)
 
     ''' <summary>Replaces the document's text, as a user typing it would.</summary>
     Public Shared Sub Type(text As String)

@@ -16,6 +16,12 @@ Namespace WordHost
         Private Shared Function HotKeyFind(mods As Integer, vk As Integer, ByRef hwnd As Integer, ByRef id As Integer) As Integer
         End Function
 
+        Private Delegate Function WindowAlive(hwnd As Integer) As Integer
+        <DllImport("user32")>
+        Private Shared Sub HotKeyWatch(alive As WindowAlive)
+        End Sub
+        Private Shared ReadOnly aliveCheck As WindowAlive = Function(hwnd) If(Control.FromHandle(New IntPtr(hwnd)) Is Nothing, 0, 1)
+
         Public ReadOnly Application As New Microsoft.Office.Interop.Word.Application
         Public ReadOnly AddIn As AddInBase
         Public ReadOnly Ribbons As RibbonBase()
@@ -35,6 +41,7 @@ Namespace WordHost
             Text = "文書 - Word"
             Size = New Size(1200, 800)
             KeyPreview = True
+            HotKeyWatch(aliveCheck)
             ' Like an installation of 32-bit Word, the host records its platform.
             Try
                 Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Office\ClickToRun\Configuration", "Platform", "x86")

@@ -3,12 +3,19 @@
  * this library, and the host stand-in asks it with the extra export HotKeyFind(mods, vk, &hwnd,
  * &id), which returns 1 and fills hwnd and id when that key is registered (0 otherwise), to
  * deliver WM_HOTKEY itself. As on Windows, a key (modifiers + virtual key) registered once
- * cannot be registered again (RegisterHotKey returns 0), and registering a window's id twice
- * keeps both until each is unregistered. The MOD_NOREPEAT flag (0x4000) is ignored. */
+ * cannot be registered again (RegisterHotKey returns 0) while its window lives; the host tells
+ * which windows live through HotKeyWatch, so a destroyed window's keys are released. Registering
+ * a window's id twice keeps both until each is unregistered. MOD_NOREPEAT (0x4000) is ignored. */
 #define MAX_KEYS 64
 
 static struct { int hwnd, id, mods, vk; } keys[MAX_KEYS];
 static int count;
+static int (*alive)(int hwnd);
+
+void HotKeyWatch(int (*window_alive)(int hwnd))
+{
+    alive = window_alive;
+}
 
 int HotKeyFind(int mods, int vk, int *hwnd, int *id)
 {
@@ -22,9 +29,13 @@ int HotKeyFind(int mods, int vk, int *hwnd, int *id)
     return 0;
 }
 
+int UnregisterHotKey(int hwnd, int id);
+
 int RegisterHotKey(int hwnd, int id, int mods, int vk)
 {
     int h, i;
+    if (HotKeyFind(mods, vk, &h, &i) && alive && !alive(h))
+        UnregisterHotKey(h, i);
     if (count == MAX_KEYS || HotKeyFind(mods, vk, &h, &i))
         return 0;
     keys[count].hwnd = hwnd;

@@ -1,0 +1,111 @@
+Imports System.ComponentModel
+
+''' <summary>Job 7: the player pane, with the VWSound and InputMan stand-ins.</summary>
+Public Class PlayerTests
+    Private Shared ReadOnly Folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "wreppro-player")).FullName
+
+    ''' <summary>Writes a mono 8 kHz PCM WAV of a tone.</summary>
+    Friend Shared Function Wav(name As String, seconds As Integer, Optional bits As Integer = 16, Optional amplitude As Double = 0.5) As String
+        Dim file = Path.Combine(Folder, name)
+        Dim rate = 8000, size = bits \ 8
+        Using w As New BinaryWriter(IO.File.Create(file))
+            w.Write("RIFF".ToCharArray()) : w.Write(36 + rate * seconds * size) : w.Write("WAVEfmt ".ToCharArray())
+            w.Write(16) : w.Write(CShort(1)) : w.Write(CShort(1)) : w.Write(rate) : w.Write(rate * size) : w.Write(CShort(size)) : w.Write(CShort(bits))
+            w.Write("data".ToCharArray()) : w.Write(rate * seconds * size)
+            For i = 0 To rate * seconds - 1
+                Dim v = CInt(Math.Sin(i * 0.3) * amplitude * (1 << (bits - 1)))
+                w.Write(BitConverter.GetBytes(v), 0, size)
+            Next
+        End Using
+        Return file
+    End Function
+
+    Friend Shared Function Open(file As String) As UserControlPlayer
+        Harness.Ribbon.filename = file
+        Harness.Ribbon.PlayerPlanes(True)
+        Harness.WaitUntil(Function() Harness.Ribbon.usercontrolplayerp.Created, 5)
+        Return Harness.Ribbon.usercontrolplayerp
+    End Function
+
+    Friend Shared Sub Close()
+        Harness.Ribbon.PlayerPlanes(False)
+    End Sub
+
+    Public Shared Sub WavPlaysPausesSeeksAndRunsAtItsSpeed()
+        Dim player = Open(Wav("twenty.wav", 20))
+        Try
+            Harness.Check(player.GcTxtBFileName.Text = "twenty.wav" AndAlso player.GcTimeTotal.Text = "00:00:20", "name and total")
+            player.playb()
+            Harness.Check(Harness.WaitUntil(Function() player.GcTimePlay.Text = "00:00:04", 6), "time advances")
+            Harness.Check(player.GcTrackBarPlay.Thumbs(0).Value > 0, "the bar advances")
+            player.playb()
+            Harness.Check(player.GcTimePlay.Text = "00:00:02", "pause rewinds 2 s, got " & player.GcTimePlay.Text)
+            player.fast()
+            Harness.Check(player.GcTimePlay.Text = "00:00:07", "+5 s")
+            player.rev()
+            player.rev()
+            Harness.Check(player.GcTimePlay.Text = "00:00:00", "-5 s stops at the start")
+            player.GcTrackBarPlay.Thumbs(0).Value = 50000
+            Harness.Check(player.GcTimePlay.Text = "00:00:10", "the bar moves the time")
+            player.GcTrackBarSpeed.Thumbs(0).Value = 15
+            player.playb()
+            Dim started = DateTime.Now
+            Harness.WaitUntil(Function() player.GcTimePlay.Text = "00:00:16", 10)
+            Harness.Check((DateTime.Now - started).TotalSeconds < 4.5, "twice as fast")
+            Harness.Check(Harness.WaitUntil(Function() Not player.bPlay AndAlso player.GcTimePlay.Text = "00:00:00", 5), "the end resets to the start")
+            Harness.Check(Harness.Ribbon.BtnSRStart.Enabled, "idle ribbon at the end")
+        Finally
+            Close()
+        End Try
+    End Sub
+
+    Public Shared Sub Mp3OpensAndPlays()
+        Dim mp3 = Path.Combine(Folder, "twenty.mp3")
+        Process.Start("lame", "--quiet " & Wav("twenty.wav", 20) & " " & mp3).WaitForExit()
+        Dim player = Open(mp3)
+        Try
+            Harness.Check(player.GcTimeTotal.Text = "00:00:20", "mp3 total, got " & player.GcTimeTotal.Text)
+            player.playb()
+            Harness.Check(Harness.WaitUntil(Function() player.GcTimePlay.Text = "00:00:02", 5), "mp3 plays")
+            Harness.Check(player.GcProgBarLevel.Value > 0, "the level meter moves")
+        Finally
+            Close()
+        End Try
+    End Sub
+
+    Public Shared Sub UnplayableFilesAndNoFileAreRefused()
+        Dim texts = Harness.Boxes(Sub() Open(Wav("deep.wav", 2, 24)))
+        Close()
+        Harness.Check(texts.SequenceEqual({"24bitファイルは再生できません。16bitに変換してください。"}), "24-bit refused, got " & String.Join("|", texts))
+        Dim player = Open("")
+        Try
+            Dim txt = Path.Combine(Folder, "note.txt")
+            IO.File.WriteAllText(txt, "x")
+            player.OpenFileDialogPlayFile.FileName = txt
+            texts = Harness.Boxes(Sub() GetType(FileDialog).GetMethod("OnFileOk", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                                      Invoke(player.OpenFileDialogPlayFile, New Object() {New CancelEventArgs}))
+            Harness.Check(texts.Single().StartsWith("サポートしていないコーデックです。"), "txt refused")
+            player.recfilename = ""
+            Harness.Check(Harness.Boxes(Sub() player.playb()).SequenceEqual({"ファイルが選択されていません"}), "no file")
+        Finally
+            Close()
+        End Try
+    End Sub
+
+    Public Shared Sub CounterPastesAndMovesThroughTheDocument()
+        Dim player = Open(Wav("twenty.wav", 20))
+        Try
+            player.GcTrackBarPlay.Thumbs(0).Value = 50000
+            Harness.Type("メモ ")
+            Harness.Host.Application.ActiveDocument.Range(3, 3).Select()
+            Harness.Press(Keys.Control Or Keys.F1)
+            Harness.Check(Harness.DocumentText = "メモ 00:00:10" & vbCr, "the time pasted, got " & Harness.DocumentText)
+            Harness.Type("前 ００：００：１２ 後")
+            Harness.Host.Application.ActiveDocument.Range(2, 10).Select()
+            player.GcBtnCounterMove.PerformClick()
+            Harness.Check(player.GcTimePlay.Text = "00:00:12", "moved to the selected time, got " & player.GcTimePlay.Text)
+        Finally
+            Close()
+        End Try
+    End Sub
+End Class
