@@ -46,7 +46,7 @@ L0:
         TextRange = doc.Range
         TextString = TextRange.Text
         '文書の文字列を確認 
-        If TextString = "" Then
+        If TextString = "" Or TextString = vbCr Then
             MsgBox("テキストが入力されていません。", MB_TOPMOST Or MsgBoxStyle.MsgBoxSetForeground, "W-RepPro")
             Exit Sub
         End If

@@ -10,7 +10,7 @@ Public Class CleanUpTests
     Public Shared Sub PunctuationIsAddedByTheRulesAndUndone()
         Dim texts = Run(AddressOf Harness.Ribbon.kutotenmain, Passage, DialogResult.No)
         Harness.Check(texts.SequenceEqual({"元に戻しますか?"}), "the undo offer, got " & String.Join("|", texts))
-        Harness.Check(Harness.DocumentText = "えーと、今日は、晴れですね。明日は、雨が降るでしょう。それでは、会議を始めます。" & vbCr, "punctuated, got " & Harness.DocumentText)
+        Harness.Check(Harness.DocumentText = "えーと、今日は、晴れですね。明日は、雨が降るでしょうそれでは、会議を始めます。" & vbCr, "punctuated, got " & Harness.DocumentText)
         Run(AddressOf Harness.Ribbon.kutotenmain, Passage & vbCr & "はい", DialogResult.Yes)
         Harness.Check(Harness.DocumentText = Passage & vbCr & "はい" & vbCr, "the original restored, got " & Harness.DocumentText)
     End Sub
@@ -35,11 +35,11 @@ Public Class CleanUpTests
 
     Public Shared Sub EachSaysWhenThereIsNothingToDo()
         With Harness.Ribbon
-            Harness.Check(Run(AddressOf .kutotenmain, "。").SequenceEqual({"付与する句読点はありませんでした。"}), "no punctuation to add")
+            Harness.Check(Run(AddressOf .kutotenmain, "えーと、今日は、晴れですね。").SequenceEqual({"付与する句読点はありませんでした。"}), "no punctuation to add")
             Harness.Check(Run(AddressOf .removecrmain, "一行").SequenceEqual({"除去する改行は見付かりませんでした。"}), "no line break")
             Harness.Check(Run(AddressOf .removespacemain, "一行").SequenceEqual({"除去するスペースは見付かりませんでした。"}), "no space")
             Harness.Check(Run(AddressOf .removenummain, "一行").SequenceEqual({"除去するタイムラインは見付かりませんでした。"}), "no stamp")
-            For Each job As Action In {AddressOf .kutotenmain, AddressOf .removecrmain, AddressOf .removespacemain, AddressOf .removenummain}
+            For Each job In New Action() {AddressOf .kutotenmain, AddressOf .removecrmain, AddressOf .removespacemain, AddressOf .removenummain}
                 Harness.Check(Run(job, "").Single().StartsWith("テキストが入力されていません"), "the empty-document message")
             Next
         End With

@@ -21,7 +21,7 @@ Public Class Harness
         Host.Show()
         Application.DoEvents()
         Dim passed = 0, failed = 0
-        For Each t In GetType(Harness).Assembly.GetTypes().Where(Function(x) x.Name.EndsWith("Tests")).OrderBy(Function(x) x.Name)
+        For Each t In GetType(Harness).Assembly.GetTypes().Where(Function(x) x.Name.EndsWith("Tests")).OrderBy(Function(x) x.Name <> "StartTests").ThenBy(Function(x) x.Name)
             For Each m In t.GetMethods(BindingFlags.Public Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
                 If args.Length > 0 AndAlso Not m.Name.Contains(args(0)) Then Continue For
                 Try

@@ -17,7 +17,7 @@ Public Class RecognitionTests
     End Function
 
     Private Shared Sub StartWith(button As String)
-        Harness.OnDialog = Sub(f) CType(f, FormSRStart).Controls.Find(button, True)(0).PerformClick()
+        Harness.OnDialog = Sub(f) CType(CType(f, FormSRStart).Controls.Find(button, True)(0), Button).PerformClick()
     End Sub
 
     Public Shared Sub SessionWritesStampedParagraphsAndAltJStopsIt()

@@ -40,7 +40,7 @@ Public Class StartTests
         Harness.Check(shown, "AboutBox with the version")
     End Sub
 
-    Public Shared Sub ZzOkHidesTheTab()
+    Public Shared Sub OkHidesTheTab()
         Harness.Ribbon.BtnOK.PerformClick()
         Harness.Check(Not Harness.Ribbon.TabSR.Visible, "tab hidden")
         Harness.Ribbon.TabSR.Visible = True

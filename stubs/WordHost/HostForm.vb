@@ -20,7 +20,7 @@ Namespace WordHost
         <DllImport("user32")>
         Private Shared Sub HotKeyWatch(alive As WindowAlive)
         End Sub
-        Private Shared ReadOnly aliveCheck As WindowAlive = Function(hwnd) If(Control.FromHandle(New IntPtr(hwnd)) Is Nothing, 0, 1)
+        Private Shared ReadOnly aliveCheck As WindowAlive = Function(hwnd) If(Live(hwnd) Is Nothing, 0, 1)
 
         Public ReadOnly Application As New Microsoft.Office.Interop.Word.Application
         Public ReadOnly AddIn As AddInBase
@@ -101,7 +101,7 @@ Namespace WordHost
             Dim vk = CInt(keyData And Keys.KeyCode)
             Dim hwnd, id As Integer
             If HotKeyFind(mods, vk, hwnd, id) = 1 Then
-                Dim target = Control.FromHandle(New IntPtr(hwnd))
+                Dim target = Live(hwnd)
                 If target IsNot Nothing Then
                     Dim hotkey = Message.Create(target.Handle, &H312, New IntPtr(id), New IntPtr((vk << 16) Or mods))
                     RibbonControl.Guard(Sub() GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {hotkey}))
@@ -109,6 +109,11 @@ Namespace WordHost
                 End If
             End If
             Return MyBase.ProcessCmdKey(msg, keyData)
+        End Function
+
+        Private Shared Function Live(hwnd As Integer) As Control
+            Dim window = Control.FromHandle(New IntPtr(hwnd))
+            Return If(window Is Nothing OrElse window.IsDisposed, Nothing, window)
         End Function
 
         Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
