@@ -16,6 +16,7 @@ Public Class Harness
 
     <STAThread>
     Public Shared Function Main(args As String()) As Integer
+        If args.Length > 0 AndAlso args(0) = "--close" Then Return CloseHost()
         StartService()
         Host = New WordHost.HostForm("WRepPro.dll")
         Host.Show()
@@ -23,7 +24,7 @@ Public Class Harness
         Dim passed = 0, failed = 0
         For Each t In GetType(Harness).Assembly.GetTypes().Where(Function(x) x.Name.EndsWith("Tests")).OrderBy(Function(x) x.Name <> "StartTests").ThenBy(Function(x) x.Name)
             For Each m In t.GetMethods(BindingFlags.Public Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
-                If args.Length > 0 AndAlso Not m.Name.Contains(args(0)) Then Continue For
+                If args.Length > 0 AndAlso Not args.Any(Function(a) m.Name.Contains(a)) Then Continue For
                 Try
                     m.Invoke(Nothing, Nothing)
                     passed += 1
@@ -37,6 +38,15 @@ Public Class Harness
         service.Kill()
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Return If(failed = 0 AndAlso passed > 0, 0, 1)
+    End Function
+
+    ''' <summary>Opens a host and closes it, as StartTests.ClosingEndsTheDriverAndTheHost runs it.</summary>
+    Private Shared Function CloseHost() As Integer
+        Dim window As New WordHost.HostForm("WRepPro.dll")
+        window.Show()
+        Application.DoEvents()
+        window.Close()
+        Return 3
     End Function
 
     ''' <summary>Starts the service stand-in on 127.0.0.1 and waits until it listens.</summary>

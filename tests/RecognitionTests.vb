@@ -59,6 +59,24 @@ Public Class RecognitionTests
         End Try
     End Sub
 
+    Public Shared Sub FileModeWithPlayerSyncPlaysAndStampsFromThePlayer()
+        Harness.OnDialog = Sub(f)
+                               Dim start = CType(f, FormSRStart)
+                               start.RBtnRec.Checked = True
+                               start.BtnStart.PerformClick()
+                           End Sub
+        Harness.Ribbon.filename = PlayerTests.Wav("twenty.wav", 20)
+        Try
+            Start("", "一つ目", "二つ目")
+            Harness.Check(Harness.Ribbon.usercontrolplayerp.bPlay, "the player plays")
+            Harness.Check(Harness.WaitUntil(Function() Paragraphs().Length = 2, 60), "two paragraphs, got " & Harness.DocumentText)
+            Harness.Check(Paragraphs().All(Function(p) p Like "00:00:[01]#  *"), "stamped from the player, got " & Harness.DocumentText)
+            Harness.Ribbon.BtnSRStop_Click(Nothing, Nothing)
+        Finally
+            PlayerTests.Close()
+        End Try
+    End Sub
+
     Public Shared Sub BackOrNoMicrophoneStartsNothing()
         StartWith("BtnBack")
         Harness.Check(Start("").Count = 0 AndAlso Harness.Ribbon.BtnSRStart.Enabled, "back leaves the buttons idle")

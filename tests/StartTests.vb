@@ -1,4 +1,4 @@
-''' <summary>Jobs 1, 2, 16, 17: start-up behind the registry check, licence refusal, version, licence tab.</summary>
+''' <summary>Jobs 1, 2, 16, 17, 18: start-up behind the registry check, licence refusal, version, licence tab.</summary>
 Public Class StartTests
     Public Shared Sub RegistryCheckRefusesAndShowsOnlyTheLicenceGroup()
         With Harness.Ribbon
@@ -38,6 +38,15 @@ Public Class StartTests
         Harness.Ribbon.BtnVersion.PerformClick()
         timer.Stop()
         Harness.Check(shown, "AboutBox with the version")
+    End Sub
+
+    Public Shared Sub ClosingEndsTheDriverAndTheHost()
+        Dim driver = Path.Combine(Path.GetTempPath(), "chromedriver")
+        File.Copy("/bin/sleep", driver, True)
+        Dim running = Process.Start(driver, "60")
+        Dim host = Process.Start(New ProcessStartInfo("mono", "Tests.exe --close") With {.UseShellExecute = False})
+        Harness.Check(host.WaitForExit(20000) AndAlso host.ExitCode <> 3, "the host process ended by the add-in")
+        Harness.Check(running.WaitForExit(5000), "chromedriver ended")
     End Sub
 
     Public Shared Sub OkHidesTheTab()

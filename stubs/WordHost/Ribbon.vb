@@ -214,7 +214,7 @@ Namespace Microsoft.Office.Tools.Ribbon
     ''' <summary>A group of controls; the host window shows it as a titled box.</summary>
     Public Class RibbonGroup
         Inherits RibbonControl
-        Private ReadOnly panel As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True, .WrapContents = False}
+        Private ReadOnly panel As New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
 
         Public Sub New()
             MyBase.New(New GroupBox With {.AutoSizeMode = AutoSizeMode.GrowAndShrink})
@@ -247,11 +247,10 @@ Namespace Microsoft.Office.Tools.Ribbon
 
     Public Class RibbonTab
         Inherits RibbonControl
-        Private ReadOnly panel As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False}
+        Private ReadOnly panel As New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
 
         Public Sub New()
             MyBase.New(New GroupBox With {.Dock = DockStyle.Top, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink})
-            panel.AutoSize = True
             Control.Controls.Add(panel)
         End Sub
 
