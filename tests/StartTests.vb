@@ -15,6 +15,7 @@ Public Class StartTests
             Harness.Check(.BtnSRStart.Enabled AndAlso Not .BtnSRStop.Enabled AndAlso Not .BtnReset.Enabled, "idle buttons")
             Harness.Check(.ComBRefresh.Text = "10", "refresh 10")
             Harness.Check(.formhotkeyp IsNot Nothing AndAlso .formwebp IsNot Nothing, "FormHotKey and FormWeb")
+            Harness.Check(Globals.ThisAddIn.AP64 = 0, "32-bit Word")
         End With
         Harness.Check(Not IO.File.Exists(recfile), "leftover recording deleted")
     End Sub
@@ -23,6 +24,17 @@ Public Class StartTests
         Dim texts = Harness.Boxes(Sub() Harness.Ribbon.BtnSRStart.PerformClick())
         Harness.Check(texts.SequenceEqual({"起動できませんでした。コード:13"}), "code 13, got " & String.Join("|", texts))
         Harness.Check(Harness.Ribbon.BtnSRStart.Enabled AndAlso Not Harness.Ribbon.BtnSRStop.Enabled, "idle buttons")
+    End Sub
+
+    Public Shared Sub LicencePageMessagesMapToTheirCodes()
+        Dim page = Path.Combine(Path.GetTempPath(), "wreppro-licence.html")
+        For Each answer In {({"SQLCHECKNG", 11}), ({"STOPKEY", 12}), ({"CHECKNG", 13}), ({"ABC", 21})}
+            File.WriteAllText(page, "<html><body><span id=""LblMsg"">" & answer(0) & "</span></body></html>")
+            Dim web As New FormWeb
+            web.WebBrowserCheck.Url = New Uri(page)
+            Harness.Check(Harness.WaitUntil(Function() web.wflgcheck <> 0, 10) AndAlso web.wflgcheck = CInt(answer(1)), answer(0) & " gives " & answer(1) & ", got " & web.wflgcheck)
+            web.Dispose()
+        Next
     End Sub
 
     Public Shared Sub VersionOpensAboutBox()
