@@ -211,17 +211,16 @@ Namespace Microsoft.Office.Tools.Ribbon
         End Class
     End Class
 
-    ''' <summary>A group of controls; the host window shows it as a titled box.</summary>
-    Public Class RibbonGroup
+    ''' <summary>A tab or a group: a titled box whose controls flow from left to right.</summary>
+    Public MustInherit Class RibbonContainer
         Inherits RibbonControl
-        Private ReadOnly panel As New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
+        Protected ReadOnly panel As New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
 
-        Public Sub New()
-            MyBase.New(New GroupBox With {.AutoSizeMode = AutoSizeMode.GrowAndShrink})
-            Control.Controls.Add(panel)
+        Protected Sub New(box As GroupBox)
+            MyBase.New(box)
+            box.AutoSizeMode = AutoSizeMode.GrowAndShrink
+            box.Controls.Add(panel)
         End Sub
-
-        Public ReadOnly Property Items As New ControlList(panel)
 
         Public Sub SuspendLayout()
         End Sub
@@ -229,6 +228,17 @@ Namespace Microsoft.Office.Tools.Ribbon
         End Sub
         Public Sub PerformLayout()
         End Sub
+    End Class
+
+    Public Class RibbonGroup
+        Inherits RibbonContainer
+
+        Public Sub New()
+            MyBase.New(New GroupBox)
+            Items = New ControlList(panel)
+        End Sub
+
+        Public ReadOnly Property Items As ControlList
     End Class
 
     Public Class ControlList
@@ -246,22 +256,14 @@ Namespace Microsoft.Office.Tools.Ribbon
     End Class
 
     Public Class RibbonTab
-        Inherits RibbonControl
-        Private ReadOnly panel As New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
+        Inherits RibbonContainer
 
         Public Sub New()
-            MyBase.New(New GroupBox With {.Dock = DockStyle.Top, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink})
-            Control.Controls.Add(panel)
+            MyBase.New(New GroupBox With {.Dock = DockStyle.Top})
+            Groups = New ControlList(panel)
         End Sub
 
-        Public ReadOnly Property Groups As New ControlList(panel)
-
-        Public Sub SuspendLayout()
-        End Sub
-        Public Sub ResumeLayout(performLayout As Boolean)
-        End Sub
-        Public Sub PerformLayout()
-        End Sub
+        Public ReadOnly Property Groups As ControlList
     End Class
 
     ''' <summary>The base of a ribbon: its tabs and the Load and Close events the runtime raises.</summary>
