@@ -40,7 +40,6 @@ Namespace WordHost
         Public Sub New(addInPath As String)
             Text = "文書 - Word"
             Size = New Size(1200, 800)
-            KeyPreview = True
             HotKeyWatch(aliveCheck)
             ' Like an installation of 32-bit Word, the host records its platform.
             Try
