@@ -2017,7 +2017,9 @@ L6:
 
         ''全角スペース
         ReplaceStr = "　"
-        ' As with the line-break searches, rng carries over from the previous loop.
+        ' As the half-width search does, search the whole document less its final paragraph mark.
+        rng.Start = 0
+        rng.End = doc.Range.End - 1
         rng.Find.ClearFormatting()
         Do While rng.Find.Execute(FindText:=ReplaceStr,
                                   MatchCase:=True,

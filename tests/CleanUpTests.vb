@@ -23,6 +23,8 @@ Public Class CleanUpTests
     Public Shared Sub SpacesAreRemoved()
         Run(AddressOf Harness.Ribbon.removespacemain, "今日は 晴れ　です", DialogResult.No)
         Harness.Check(Harness.DocumentText = "今日は晴れです" & vbCr, "no spaces, got " & Harness.DocumentText)
+        Run(AddressOf Harness.Ribbon.removespacemain, " 東京 　大阪　名古屋 ", DialogResult.No)
+        Harness.Check(Harness.DocumentText = "東京大阪名古屋" & vbCr, "full-width spaces before half-width ones, got " & Harness.DocumentText)
     End Sub
 
     Public Shared Sub TimestampsAreRemovedAndUndone()
