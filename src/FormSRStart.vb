@@ -59,8 +59,8 @@ er:
         Wait(1000)               'システムの怠慢対話につかえ置く
         If p1.HasExited = False Then
             p1.Kill()
-            p1.Dispose()
         End If
+        p1.Dispose()
         Exit Sub
 er:
     End Sub

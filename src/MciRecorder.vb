@@ -73,10 +73,15 @@ Public Class MciRecorder
     End Sub
 
     Sub [Stop]()
+        Dim ret As Integer
         Call mciSendString("stop file", "", 0, 0)
         ' Quotes keep a path containing spaces as one argument; the target folder is not created
-        ' here.
-        Call mciSendString("save file """ & _PathWaveFile & """", "", 0, 0)
+        ' here. A missing folder, or a device that did not open, makes the save fail, and that is
+        ' raised once the device is closed.
+        ret = mciSendString("save file """ & _PathWaveFile & """", "", 0, 0)
         Call mciSendString("close file", "", 0, 0)
+        If ret <> 0 Then
+            Throw New IO.IOException("MCI error " & ret & ": the recording was not saved to " & _PathWaveFile)
+        End If
     End Sub
 End Class

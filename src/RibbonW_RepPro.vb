@@ -184,8 +184,8 @@ L0:
         Next
 
         ' AP64 = 1 means 64-bit Office, where the player is a separate Player.exe held in
-        ' procPlay.
-        If Globals.ThisAddIn.AP64 = 1 AndAlso procPlay.HasExited = False Then
+        ' procPlay, which stays Nothing until the player is first opened.
+        If Globals.ThisAddIn.AP64 = 1 AndAlso procPlay IsNot Nothing AndAlso procPlay.HasExited = False Then
             procPlay.Kill()
             procPlay.Close()
             procPlay.Dispose()
@@ -238,8 +238,8 @@ L0:
         Wait(1000)
         If p1.HasExited = False Then
             p1.Kill()
-            p1.Dispose()
         End If
+        p1.Dispose()
 
         Exit Sub
 
@@ -700,7 +700,6 @@ L0:
                                       usercontrolpretextbp.PreTextB.Text = clearstr
                                   End If
                                   usercontrolpretextbp.PreTextB.ScrollToCaret()
-                                  usercontrolpretextbp.PreTextB.Text = clearstr
                                   usercontrolpretextbp.PreTextB.ScrollToCaret()
                               End If
                           End Sub)

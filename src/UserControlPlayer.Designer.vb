@@ -534,7 +534,7 @@ Partial Class UserControlPlayer
         'OpenFileDialogPlayFile
         '
         Me.OpenFileDialogPlayFile.Filter = "オーディオファイル(*.wav;*.mp3;*.wma)|*.wav;*.mp3;*.wma"
-        Me.OpenFileDialogPlayFile.InitialDirectory = "System.Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)"
+        Me.OpenFileDialogPlayFile.InitialDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)
         Me.OpenFileDialogPlayFile.Title = "オーディオファイルを開く"
         '
         'UserControlPlayer

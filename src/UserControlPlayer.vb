@@ -238,10 +238,11 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' The file name is handed back to the ribbon so the next Load can reopen it. Hotkeys are
-    ''' released so the keys return to other applications.
+    ''' The file name and position are handed back so the next Load can reopen them. Hotkeys are
+    ''' released so the keys return to other applications. This runs while the window handle still
+    ''' exists; once the control is disposed, Handle can no longer be read.
     ''' </summary>
-    Private Sub UserControlPlayer_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+    Private Sub UserControlPlayer_HandleDestroyed(sender As Object, e As EventArgs) Handles MyBase.HandleDestroyed
         On Error GoTo L0
         Globals.Ribbons.RibbonW_RepPro.filename = recfilename
         Dim ret = UnregisterHotKey(Me.Handle.ToInt32(), WM_MyHotkeyId1)
@@ -251,6 +252,8 @@ L0:
         ret = UnregisterHotKey(Me.Handle.ToInt32(), WM_MyHotkeyId5)
         ' This pauses the sound and applies the rewind, like a manual pause.
         pauseback()
+        trackbarvalue = GcTrackBarPlay.Thumbs(0).Value
+        playclose()
         Exit Sub
 L0:
     End Sub
@@ -259,8 +262,8 @@ L0:
     Private Sub UserControlPlayer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         On Error GoTo L0
         ' Ids WM_USER+1 to +5 map to Esc, F5, F6, Ctrl+F1 and Ctrl+Tab. The same ids must be used
-        ' in WndProc, regkey, unregkey and Disposed. The return values are not checked, so a key
-        ' already taken elsewhere fails silently.
+        ' in WndProc, regkey, unregkey and HandleDestroyed. The return values are not checked, so a
+        ' key already taken elsewhere fails silently.
         Dim ret = RegisterHotKey(Me.Handle.ToInt32(), WM_MyHotkeyId1, [ModifierFlags].None, MyHotkeyVirtualKey1)
         ret = RegisterHotKey(Me.Handle.ToInt32(), WM_MyHotKeyId2, [ModifierFlags].None, MyHotkeyVirtualKey2)
         ret = RegisterHotKey(Me.Handle.ToInt32(), WM_MyHotkeyId3, [ModifierFlags].None, MyHotkeyVirtualKey3)
@@ -275,7 +278,7 @@ L0:
         GcBtnRight.Enabled = False
         GcTrackBarPlay.Enabled = False
 
-        ' Load reopens the file whose name Disposed stored on the ribbon.
+        ' Load reopens the file whose name HandleDestroyed stored on the ribbon.
         recfilename = Globals.Ribbons.RibbonW_RepPro.filename
         playfilename = recfilename
         If playfilename <> "" Then
@@ -284,10 +287,14 @@ L0:
 
             Dim ret2 = VWSoundGetFileInfo(hwndrec, wfileinfo)
 
-            ' 24-bit files are rejected after opening, and the controls stay disabled.
+            ' 24-bit files are rejected after opening: the file is closed and forgotten, and the
+            ' controls stay disabled.
             If wfileinfo.BitsPerSample = 24 Then
                 MsgBox("24bitファイルは再生できません。16bitに変換してください。", MsgBoxStyle.MsgBoxSetForeground Or MB_TOPMOST, "W_RepPro")
-
+                playclose()
+                hwndrec = IntPtr.Zero
+                recfilename = ""
+                Globals.Ribbons.RibbonW_RepPro.filename = recfilename
                 Exit Sub
             End If
             GcTxtBFileName.Text = System.IO.Path.GetFileName(recfilename)
@@ -330,7 +337,8 @@ L0:
 
     Private Sub OpenFileDialogPlayFile_FileOk(sender As Object, e As CancelEventArgs) Handles OpenFileDialogPlayFile.FileOk
         On Error GoTo L0
-        ' The name is stored on the ribbon before the extension and bit depth checks below.
+        ' The name is stored on the ribbon before the extension and bit depth checks below; the
+        ' bit depth check clears it again.
         recfilename = OpenFileDialogPlayFile.FileName
         Globals.Ribbons.RibbonW_RepPro.filename = recfilename
         playfilename = recfilename
@@ -341,13 +349,21 @@ L0:
             MsgBox("サポートしていないコーデックです。" + vbCrLf + "本ソフトで再生できるのは、mp3形式/wma形式/wav形式です。", MsgBoxStyle.MsgBoxSetForeground Or MB_TOPMOST, "W_RepPro")
             Exit Sub
         End If
+        ' The file open so far is closed before the new one replaces its handle.
+        If hwndrec <> IntPtr.Zero Then
+            playclose()
+        End If
         hwndrec = VWSoundOpen(recfilename, 0, 0, Handle)
 
         Dim ret = VWSoundGetFileInfo(hwndrec, wfileinfo)
 
+        ' As in Load, a 24-bit file is closed and forgotten, so "no file" is what play reports.
         If wfileinfo.BitsPerSample = 24 Then
             MsgBox("24bitファイルは再生できません。16bitに変換してください。", MsgBoxStyle.MsgBoxSetForeground Or MB_TOPMOST, "W_RepPro")
-
+            playclose()
+            hwndrec = IntPtr.Zero
+            recfilename = ""
+            Globals.Ribbons.RibbonW_RepPro.filename = recfilename
             Exit Sub
         End If
         GcTxtBFileName.Text = System.IO.Path.GetFileName(recfilename)
@@ -702,6 +718,7 @@ L1:
         ret = UnregisterHotKey(Me.Handle.ToInt32(), WM_MyHotkeyId5)
     End Sub
     Dim playfilename As String
-    Dim trackbarvalue As Integer
+    ' Shared, as each opening of the pane creates a new control.
+    Shared trackbarvalue As Integer
 
 End Class

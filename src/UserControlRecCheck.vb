@@ -140,7 +140,11 @@ L0:
         Exit Sub
 
 L0:
-
+        ' The recorder raises when the recording was not saved.
+        TimerRec.Stop()
+        TSBtnSoundRec.Enabled = True
+        TSBtnSoundRecStop.Enabled = False
+        MsgBox("録音できませんでした。", MsgBoxStyle.MsgBoxSetForeground Or MB_TOPMOST, "W-RepPro")
     End Sub
 
     Private Sub TimerPlay_Tick(sender As Object, e As EventArgs) Handles TimerPlay.Tick
@@ -298,6 +302,9 @@ L0:
         fss.Close()
         Exit Sub
 L0:
+        If fss IsNot Nothing Then
+            fss.Close()
+        End If
     End Sub
 
     Private Sub TSBtnSoundRecStop_Click(sender As Object, e As EventArgs) Handles TSBtnSoundRecStop.Click
@@ -317,6 +324,10 @@ L0:
 
         Exit Sub
 L0:
+        ' The recorder raises when the recording was not saved.
+        TSBtnSoundRec.Enabled = True
+        TSBtnSoundRecStop.Enabled = False
+        MsgBox("録音できませんでした。", MsgBoxStyle.MsgBoxSetForeground Or MB_TOPMOST, "W-RepPro")
     End Sub
 
     Private Sub TSBtnSoundPlay_Click(sender As Object, e As EventArgs) Handles TSBtnSoundPlay.Click
@@ -335,7 +346,8 @@ L0:
             If (hwnwav <> IntPtr.Zero) Then
                 VWSoundPlay(hwnwav)
                 TimerPlay.Start()
-
+            Else
+                Exit Sub
             End If
         Else
 

@@ -16,11 +16,11 @@ Public Class UserControlTTS
             End If
 
         Next i
-        ' With no matching voice this raises, and the jump to L0 also skips setting doc.
-        TSComBTTS.SelectedIndex = 0
         ' The document is taken once at load; later reading and highlighting use it, not whichever
         ' document is active then.
         doc = Globals.ThisAddIn.Application.ActiveDocument
+        ' With no matching voice this raises, and the combo box stays empty.
+        TSComBTTS.SelectedIndex = 0
 L0:
     End Sub
     Private Sub TSComBTTS_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TSComBTTS.SelectedIndexChanged

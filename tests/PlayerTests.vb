@@ -73,23 +73,54 @@ Public Class PlayerTests
         End Try
     End Sub
 
+    <Runtime.InteropServices.DllImport("VWSound.dll")>
+    Private Shared Function VWSoundGetTimeCounter(handle As IntPtr) As Long
+    End Function
+
+    ''' <summary>Picks file in the player's open dialog; returns the message boxes shown.</summary>
+    Private Shared Function Pick(player As UserControlPlayer, file As String) As List(Of String)
+        player.OpenFileDialogPlayFile.FileName = file
+        Return Harness.Boxes(Sub() GetType(FileDialog).GetMethod("OnFileOk", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                                   Invoke(player.OpenFileDialogPlayFile, New Object() {New CancelEventArgs}))
+    End Function
+
+    ''' <summary>Plays from 00:00:10 and pauses, leaving the sound open away from its start.</summary>
+    Private Shared Function PlayedSound(player As UserControlPlayer) As IntPtr
+        player.GcTrackBarPlay.Thumbs(0).Value = 50000
+        player.playb()
+        player.playb()
+        Harness.Check(VWSoundGetTimeCounter(player.hwndrec) > 0, "the sound open at 00:00:08")
+        Return player.hwndrec
+    End Function
+
     Public Shared Sub UnplayableFilesAndNoFileAreRefused()
         Dim texts = Harness.Boxes(Sub() Open(Wav("deep.wav", 2, 24)))
         Close()
         Harness.Check(texts.SequenceEqual({"24bitファイルは再生できません。16bitに変換してください。"}), "24-bit refused, got " & String.Join("|", texts))
-        Dim player = Open("")
+        Dim player = Open(Wav("twenty.wav", 20))
         Try
+            Dim sound = PlayedSound(player)
+            Harness.Check(Pick(player, Wav("deep.wav", 2, 24)).SequenceEqual({"24bitファイルは再生できません。16bitに変換してください。"}), "24-bit refused in the dialog")
+            Harness.Check(VWSoundGetTimeCounter(sound) = 0, "the previous sound closed")
+            Harness.Check(Harness.Ribbon.filename = "" AndAlso Harness.Boxes(Sub() player.playb()).SequenceEqual({"ファイルが選択されていません"}), "the refused file is not kept")
             Dim txt = Path.Combine(Folder, "note.txt")
             IO.File.WriteAllText(txt, "x")
-            player.OpenFileDialogPlayFile.FileName = txt
-            texts = Harness.Boxes(Sub() GetType(FileDialog).GetMethod("OnFileOk", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
-                                      Invoke(player.OpenFileDialogPlayFile, New Object() {New CancelEventArgs}))
+            texts = Pick(player, txt)
             Harness.Check(texts.Single().StartsWith("サポートしていないコーデックです。"), "txt refused")
-            player.recfilename = ""
-            Harness.Check(Harness.Boxes(Sub() player.playb()).SequenceEqual({"ファイルが選択されていません"}), "no file")
         Finally
             Close()
         End Try
+    End Sub
+
+    <Runtime.InteropServices.DllImport("user32")>
+    Private Shared Function HotKeyFind(mods As Integer, vk As Integer, ByRef hwnd As Integer, ByRef id As Integer) As Integer
+    End Function
+
+    Public Shared Sub ClosingReleasesTheKeysAndTheSound()
+        Dim sound = PlayedSound(Open(Wav("twenty.wav", 20)))
+        Close()
+        Harness.Check(HotKeyFind(0, Keys.Escape, 0, 0) = 0, "Esc released")
+        Harness.Check(VWSoundGetTimeCounter(sound) = 0, "the sound closed")
     End Sub
 
     Public Shared Sub CounterPastesAndMovesThroughTheDocument()

@@ -39,7 +39,12 @@ Public Class RecCheckTests
                                       End Sub)
             Harness.Check(texts.SequenceEqual({"10秒間の入力音声を録音しました。"}), "stopped after 10 s")
             Harness.Check(pane.TSTBPreLebelWord.Text = "ﾃﾞﾊﾞｲｽ反応なし" OrElse pane.TSTBPreLebelWord.Text = "状態の目安", "silence rated")
+            Environment.SetEnvironmentVariable("WREPPRO_MIC", "none")
+            pane.TSBtnSoundRec.PerformClick()
+            Harness.Check(Harness.Boxes(Sub() pane.TSBtnSoundRecStop.PerformClick()).SequenceEqual({"録音できませんでした。"}) AndAlso
+                          pane.TSBtnSoundRec.Enabled AndAlso Not pane.TSBtnSoundPlay.Enabled, "no device: the failed recording reported")
         Finally
+            Environment.SetEnvironmentVariable("WREPPRO_MIC", Nothing)
             Harness.Ribbon.RecCheckPlanes(False)
         End Try
     End Sub

@@ -32,7 +32,7 @@ Public Class RecognitionTests
         Dim stamp As New Regex("^\d\d:\d\d:\d\d  ")
         Harness.Check(Paragraphs().Select(Function(p) stamp.Replace(p, "")).SequenceEqual({"今日は晴れです", "明日は雨です", "以上です"}) AndAlso
                       Paragraphs().All(Function(p) stamp.IsMatch(p)), "stamped utterances, got " & Harness.DocumentText)
-        Harness.Check(previews.Contains("今日は晴"), "the interim text in the preview")
+        Harness.Check(previews.Any(Function(p) p Like "##:##:##  今日は晴"), "the stamped interim text in the preview")
         Harness.Ribbon.usercontrolpretextbp.PreTextB.Text = "途中"
         Harness.Press(Keys.Alt Or Keys.J)
         Harness.Check(Harness.DocumentText.EndsWith("以上です" & vbCr & "途中" & vbCr), "preview text kept, got " & Harness.DocumentText)
