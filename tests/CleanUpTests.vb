@@ -1,4 +1,4 @@
-''' <summary>Jobs 11-14: punctuation, line breaks, spaces and timestamps, each behind its licence check.</summary>
+''' <summary>Punctuation, line breaks, spaces and timestamps, each behind its licence check.</summary>
 Public Class CleanUpTests
     Private Const Passage As String = "えーと今日は晴れですね明日は雨が降るでしょうそれでは会議を始めます"
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 15: the help links. Mono 6.8 cannot hand a URL to the desktop's opener (Process.Start(url)
+''' The help links. Mono 6.8 cannot hand a URL to the desktop's opener (Process.Start(url)
 ''' throws "Cannot find the specified file"), so each button shows its failure message here.
 ''' </summary>
 Public Class HelpTests

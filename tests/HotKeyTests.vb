@@ -1,6 +1,6 @@
 Imports Microsoft.Office.Tools.Ribbon
 
-''' <summary>Job 6 and the player's keys: hotkeys delivered by the host as WM_HOTKEY.</summary>
+''' <summary>The session keys and the player's keys: hotkeys delivered by the host as WM_HOTKEY.</summary>
 Public Class HotKeyTests
     Public Shared Sub AltKStartsOnlyWithTheHotKeyBox()
         Harness.Check(Harness.Boxes(Sub() Harness.Press(Keys.Alt Or Keys.K)).SequenceEqual({"起動できませんでした。コード:13"}), "Alt+K reaches 開始 and its checks")

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-''' <summary>Job 7: the player pane, with the VWSound and InputMan stand-ins.</summary>
+''' <summary>The player pane, with the VWSound and InputMan stand-ins.</summary>
 Public Class PlayerTests
     Private Shared ReadOnly Folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "wreppro-player")).FullName
 

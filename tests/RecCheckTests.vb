@@ -1,4 +1,4 @@
-''' <summary>Job 9: the microphone check pane, with the winmm microphone stand-in and VWSound.</summary>
+''' <summary>The microphone check pane, with the winmm microphone stand-in and VWSound.</summary>
 Public Class RecCheckTests
     Private Shared ReadOnly Recording As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\SolreZo\W-RepPro\recvoice.wav"
 

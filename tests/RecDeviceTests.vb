@@ -1,4 +1,4 @@
-''' <summary>Job 8: 録音デバイス hands the Sound panel's command to the command interpreter that ComSpec names.</summary>
+''' <summary>録音デバイス hands the Sound panel's command to the command interpreter that ComSpec names.</summary>
 Public Class RecDeviceTests
     Public Shared Sub RecDeviceRunsComSpecWithTheSoundPanel()
         Dim said = Path.Combine(Path.GetTempPath(), "wreppro-comspec.txt")

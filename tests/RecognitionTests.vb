@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-''' <summary>Jobs 3-5: a recognition session behind its licence checks, with the service stand-in.</summary>
+''' <summary>A recognition session behind its licence checks, with the service stand-in.</summary>
 Public Class RecognitionTests
     Private Shared Function Start(mic As String, ParamArray utterances As String()) As List(Of String)
         File.WriteAllLines(Harness.Utterances, utterances)

@@ -1,4 +1,4 @@
-''' <summary>Jobs 1, 2, 16, 17, 18: start-up behind the registry check, licence refusal, version, licence tab.</summary>
+''' <summary>Start-up behind the registry check, licence refusal, version, licence tab.</summary>
 Public Class StartTests
     Public Shared Sub RegistryCheckRefusesAndShowsOnlyTheLicenceGroup()
         With Harness.Ribbon

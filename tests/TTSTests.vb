@@ -1,4 +1,4 @@
-''' <summary>Job 10: the read-aloud pane, with the SpeechLib stand-in.</summary>
+''' <summary>The read-aloud pane, with the SpeechLib stand-in.</summary>
 Public Class TTSTests
     Private Shared Function Spoken(pane As UserControlTTS, text As String, stopAfter As Integer) As List(Of String)
         Harness.Type(text)
