@@ -100,11 +100,11 @@ Public Class FormWeb
         Me.TopMost = False
 
         Dim chromeProcess() As Process = Process.GetProcessesByName("chrome")
-        Dim strgifCD As Integer = 0
+        Dim chromeflg As Integer = 0
         For Each chromp As Process In chromeProcess
-            strgifCD = 1
+            chromeflg = 1
         Next chromp
-        If strgifCD = 0 Then
+        If chromeflg = 0 Then
             With Globals.Ribbons.RibbonW_RepPro
                 .BtnSRStart.Enabled = True
                 .BtnSRStop.Enabled = False

@@ -1750,7 +1750,7 @@ L0:
             Next
         Finally
             If mecabhin IsNot Nothing Then
-                DirectCast(mecabhin, IDisposable).Dispose()
+                mecabhin.Dispose()
             End If
         End Try
         ' Example: "はい☆、では、、" becomes "はい" + CRLF + "では、". Doubled 、 collapse, ☆ returns to a

@@ -429,7 +429,6 @@ L0:
             bPlay = True
             If hwndrec <> IntPtr.Zero Then
                 VWSoundSeek(hwndrec, GcTrackBarPlay.Thumbs(0).Value / GcTrackBarPlay.Maximum * wfileinfo.TotalTime)
-                Dim time As TimeSpan = GcTimePlay.Value
                 VWSoundPlay(hwndrec)
             End If
         Else    '再生している場合
@@ -455,7 +454,6 @@ L1:
         If hwndrec <> IntPtr.Zero Then
             VWSoundPause(hwndrec)
             VWSoundSeek(hwndrec, GcTrackBarPlay.Thumbs(0).Value / GcTrackBarPlay.Maximum * wfileinfo.TotalTime)
-            Dim time As TimeSpan = GcTimePlay.Value
         End If
         Exit Sub
 L0:
